@@ -3,6 +3,7 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.IO;
 using System.Reflection;
 using System.Runtime.ExceptionServices;
 using System.Windows.Forms;
@@ -101,6 +102,25 @@ public class B4pTests {
 			Assert.False(Field<Control>(program, cancel).Visible || Field<Control>(program, accept).Visible);
 			Assert.True(Field<Control>(program, other).Visible && Field<Control>(program, "__main_btncancel").Visible);
 		});
+	}
+
+	[Theory]
+	[InlineData("__main_btnss", "__main_acceptss", "keybd_event 223 down\nkeybd_event 223 up\n")]
+	[InlineData("__main_btnrestart", "__main_acceptsoft", "KernelIoControl reboot\n")]
+	public void AcceptReachesTheDevice(string button, string accept, string records) {
+		string log = Path.GetTempFileName();
+		Environment.SetEnvironmentVariable("COREDLL_LOG", log);
+		try {
+			Start(program => {
+				Raise(program, button, "OnMouseDown");
+				Raise(program, accept, "OnClick");
+			});
+			Assert.Equal(records, File.ReadAllText(log));
+		}
+		finally {
+			Environment.SetEnvironmentVariable("COREDLL_LOG", null);
+			File.Delete(log);
+		}
 	}
 
 	[Fact]
