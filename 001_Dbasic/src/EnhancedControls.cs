@@ -108,10 +108,11 @@ public class CEnhancedPicture : Control, IEnhancedControl {
 		Rectangle place = new Rectangle(Point.Empty, MyBitmap.Size);
 		if (imageMode == "cCenterImage")
 			place.Offset((Width - MyBitmap.Width) / 2, (Height - MyBitmap.Height) / 2);
-		ImageAttributes attributes = new ImageAttributes();
-		if (transparent)
-			attributes.SetColorKey(b4p.transColor, b4p.transColor);
-		graphics.DrawImage(MyBitmap, place, 0, 0, MyBitmap.Width, MyBitmap.Height, GraphicsUnit.Pixel, attributes);
+		using (ImageAttributes attributes = new ImageAttributes()) {
+			if (transparent)
+				attributes.SetColorKey(b4p.transColor, b4p.transColor);
+			graphics.DrawImage(MyBitmap, place, 0, 0, MyBitmap.Width, MyBitmap.Height, GraphicsUnit.Pixel, attributes);
+		}
 	}
 }
 
