@@ -4,6 +4,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <stdint.h>
+#include <string.h>
 #include <time.h>
 
 #define IOCTL_HAL_REBOOT 0x0101003C
@@ -40,11 +41,18 @@ int GetTickCount(void) {
 	return (int)(uint32_t)(now.tv_sec * 1000 + now.tv_nsec / 1000000);
 }
 
-/* Byte 0: mains (0 off, 1 on); byte 2: battery percent, 255 when unknown. */
-int GetSystemPowerStatusEx(unsigned char *status) {
-	const char *acLine = getenv("COREDLL_ACLINE"), *battery = getenv("COREDLL_BATTERY");
-	status[0] = acLine ? atoi(acLine) : 1;
-	status[2] = battery ? atoi(battery) : 255;
+/* The whole SYSTEM_POWER_STATUS_EX, 24 bytes. Byte 0: mains (0 off, 1 on); byte 2: battery
+   percent, 255 when unknown; every other field unknown (all ones). As on the device, the
+   status is read anew only when update is set; else the last one read is given. */
+int GetSystemPowerStatusEx(unsigned char *status, int update) {
+	static unsigned char last[24];
+	if (update) {
+		const char *acLine = getenv("COREDLL_ACLINE"), *battery = getenv("COREDLL_BATTERY");
+		memset(last, 0xFF, sizeof last);
+		last[0] = acLine ? atoi(acLine) : 1;
+		last[2] = battery ? atoi(battery) : 255;
+	}
+	memcpy(status, last, sizeof last);
 	return 1;
 }
 

@@ -53,8 +53,8 @@ Public Class lorsaRel
 	End Function
 
 	''' <summary>
-	''' Keep field order and sizes as they are: b1 is read as mains status and b3 as battery
-	''' percent.
+	''' The device's whole SYSTEM_POWER_STATUS_EX, 24 bytes, which it fills in full: keep field
+	''' order and sizes as they are: b1 is read as mains status and b3 as battery percent.
 	''' </summary>
 	Protected Friend Structure SPS
 		Public b1 As Byte
@@ -63,6 +63,12 @@ Public Class lorsaRel
 		Public b4 As Byte
 		Public i1 As Integer
 		Public i2 As Integer
+		Public b5 As Byte
+		Public b6 As Byte
+		Public b7 As Byte
+		Public b8 As Byte
+		Public i3 As Integer
+		Public i4 As Integer
 	End Structure
 
 
@@ -75,14 +81,14 @@ Public Class lorsaRel
 	Const MB_ICONQUESTION As Integer = &H20
 	Const MB_OK As Integer = &H0
 
-	Private Declare Function GetSystemPowerStatusEx Lib "coredll.dll" (ByRef ps As SPS) As Boolean
+	Private Declare Function GetSystemPowerStatusEx Lib "coredll.dll" (ByRef ps As SPS, ByVal fUpdate As Boolean) As Boolean
 
 	Public Function GetACLineStatus() As Integer
 		Dim r As Boolean
 		Dim ps As SPS
 		Dim lStatus As Integer
 		Try
-			r = GetSystemPowerStatusEx(ps)
+			r = GetSystemPowerStatusEx(ps, True)
 			lStatus = ps.b1
 		Catch ex As Exception
 			' Failure also yields 0, so 0 alone does not tell a failed call from a real status.
@@ -98,7 +104,7 @@ Public Class lorsaRel
 		Dim ps As SPS
 		Dim lStatus As Integer
 		Try
-			r = GetSystemPowerStatusEx(ps)
+			r = GetSystemPowerStatusEx(ps, True)
 			lStatus = ps.b3
 		Catch ex As Exception
 			lStatus = 0
