@@ -42,17 +42,13 @@ int GetTickCount(void) {
 }
 
 /* The whole SYSTEM_POWER_STATUS_EX, 24 bytes. Byte 0: mains (0 off, 1 on); byte 2: battery
-   percent, 255 when unknown; every other field unknown (all ones). As on the device, the
-   status is read anew only when update is set; else the last one read is given. */
+   percent, 255 when unknown; every other field unknown (all ones). The status is always read
+   anew, so update changes nothing here. */
 int GetSystemPowerStatusEx(unsigned char *status, int update) {
-	static unsigned char last[24];
-	if (update) {
-		const char *acLine = getenv("COREDLL_ACLINE"), *battery = getenv("COREDLL_BATTERY");
-		memset(last, 0xFF, sizeof last);
-		last[0] = acLine ? atoi(acLine) : 1;
-		last[2] = battery ? atoi(battery) : 255;
-	}
-	memcpy(status, last, sizeof last);
+	const char *acLine = getenv("COREDLL_ACLINE"), *battery = getenv("COREDLL_BATTERY");
+	memset(status, 0xFF, 24);
+	status[0] = acLine ? atoi(acLine) : 1;
+	status[2] = battery ? atoi(battery) : 255;
 	return 1;
 }
 
