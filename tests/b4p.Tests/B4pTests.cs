@@ -1,5 +1,5 @@
-// Jobs P1 to P7: the program started as Main starts it, on a display, and pressed through its
-// controls' own events.
+// The program started as Main starts it, on a display, and pressed through its controls' own
+// events.
 using System;
 using System.ComponentModel;
 using System.Drawing;

@@ -1,4 +1,4 @@
-' Jobs L1 to L5: lorsaRel on the stand-in of the device's kernel library (stubs/coredll.c).
+' lorsaRel on the stand-in of the device's kernel library (stubs/coredll.c).
 Public Class LorsaRelTests
 	Private ReadOnly device As New Global.lorsaRel.lorsaRel()
 
