@@ -53,22 +53,22 @@ Public Class lorsaRel
 	End Function
 
 	''' <summary>
-	''' The device's whole SYSTEM_POWER_STATUS_EX, 24 bytes, which it fills in full: keep field
-	''' order and sizes as they are: b1 is read as mains status and b3 as battery percent.
+	''' The device's power status, all 24 bytes, which it fills in full: keep field order and sizes
+	''' as they are.
 	''' </summary>
-	Protected Friend Structure SPS
-		Public b1 As Byte
-		Public b2 As Byte
-		Public b3 As Byte
-		Public b4 As Byte
-		Public i1 As Integer
-		Public i2 As Integer
-		Public b5 As Byte
-		Public b6 As Byte
-		Public b7 As Byte
-		Public b8 As Byte
-		Public i3 As Integer
-		Public i4 As Integer
+	Protected Friend Structure SYSTEM_POWER_STATUS_EX
+		Public ACLineStatus As Byte
+		Public BatteryFlag As Byte
+		Public BatteryLifePercent As Byte
+		Public Reserved1 As Byte
+		Public BatteryLifeTime As Integer
+		Public BatteryFullLifeTime As Integer
+		Public Reserved2 As Byte
+		Public BackupBatteryFlag As Byte
+		Public BackupBatteryLifePercent As Byte
+		Public Reserved3 As Byte
+		Public BackupBatteryLifeTime As Integer
+		Public BackupBatteryFullLifeTime As Integer
 	End Structure
 
 
@@ -81,15 +81,15 @@ Public Class lorsaRel
 	Const MB_ICONQUESTION As Integer = &H20
 	Const MB_OK As Integer = &H0
 
-	Private Declare Function GetSystemPowerStatusEx Lib "coredll.dll" (ByRef ps As SPS, ByVal fUpdate As Boolean) As Boolean
+	Private Declare Function GetSystemPowerStatusEx Lib "coredll.dll" (ByRef ps As SYSTEM_POWER_STATUS_EX, ByVal fUpdate As Boolean) As Boolean
 
 	Public Function GetACLineStatus() As Integer
 		Dim r As Boolean
-		Dim ps As SPS
+		Dim ps As SYSTEM_POWER_STATUS_EX
 		Dim lStatus As Integer
 		Try
 			r = GetSystemPowerStatusEx(ps, True)
-			lStatus = ps.b1
+			lStatus = ps.ACLineStatus
 		Catch ex As Exception
 			' Failure also yields 0, so 0 alone does not tell a failed call from a real status.
 			lStatus = 0
@@ -101,11 +101,11 @@ Public Class lorsaRel
 #Region "Power and Services"
 	Public Function GetBatteryLifePercent() As Integer
 		Dim r As Boolean
-		Dim ps As SPS
+		Dim ps As SYSTEM_POWER_STATUS_EX
 		Dim lStatus As Integer
 		Try
 			r = GetSystemPowerStatusEx(ps, True)
-			lStatus = ps.b3
+			lStatus = ps.BatteryLifePercent
 		Catch ex As Exception
 			lStatus = 0
 		End Try
