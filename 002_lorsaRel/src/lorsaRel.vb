@@ -84,11 +84,10 @@ Public Class lorsaRel
 	Private Declare Function GetSystemPowerStatusEx Lib "coredll.dll" (ByRef ps As SYSTEM_POWER_STATUS_EX, ByVal fUpdate As Boolean) As Boolean
 
 	Public Function GetACLineStatus() As Integer
-		Dim r As Boolean
 		Dim ps As SYSTEM_POWER_STATUS_EX
 		Dim lStatus As Integer
 		Try
-			r = GetSystemPowerStatusEx(ps, True)
+			GetSystemPowerStatusEx(ps, True)
 			lStatus = ps.ACLineStatus
 		Catch ex As Exception
 			' Failure also yields 0, so 0 alone does not tell a failed call from a real status.
@@ -100,11 +99,10 @@ Public Class lorsaRel
 	End Function
 #Region "Power and Services"
 	Public Function GetBatteryLifePercent() As Integer
-		Dim r As Boolean
 		Dim ps As SYSTEM_POWER_STATUS_EX
 		Dim lStatus As Integer
 		Try
-			r = GetSystemPowerStatusEx(ps, True)
+			GetSystemPowerStatusEx(ps, True)
 			lStatus = ps.BatteryLifePercent
 		Catch ex As Exception
 			lStatus = 0
